@@ -56,7 +56,7 @@ Public Class BrowserControl
     ReadOnly GroupHeaderTextOffset As New Point(2, 2)
     Const TileTextYOffset As Integer = 2
 
-    Public Content As List(Of Group)
+    Public Content As New List(Of Group)
     Public SelectedItem As Item
 
     Dim ScrollPos As Integer
@@ -88,6 +88,36 @@ Public Class BrowserControl
                 Return MyBase.IsInputKey(keyData)
         End Select
     End Function
+
+    Public Sub New()
+        InitializeComponent()
+        TileMarginLeft = 4 : TileMarginTop = 4 : TileMarginRight = 4
+        TileMarginBottom = TileTextYOffset + New Font("Arial", 7).Height
+    End Sub
+
+    ''' <summary>
+    ''' Stacks the visible groups, each header followed by its tiles flowing left to right and
+    ''' wrapping at width, then limits scrolling to how far the content reaches below the control.
+    ''' </summary>
+    Private Sub SetupLayout(ByVal width As Integer)
+        Dim y As Integer = 0
+        For Each grp In VisibleGroups
+            grp.YPosition = y
+            y += GroupHeaderHeight
+            Dim x As Integer = 0, rowHeight As Integer = 0
+            For Each itm In grp.Items
+                If x > 0 And x + itm.TotalSize.Width > width Then
+                    x = 0 : y += rowHeight : rowHeight = 0
+                End If
+                itm.Position = New Point(x, y)
+                x += itm.TotalSize.Width
+                rowHeight = Math.Max(rowHeight, itm.TotalSize.Height)
+            Next
+            y += rowHeight
+        Next
+        ScrollMax = Math.Max(0, y - Height)
+        SetScrollPos(ScrollPos)
+    End Sub
 
     Public Sub RefreshLayout()
         ' 22 pixels are kept free for the scroll strip that Paint and MouseDown use.

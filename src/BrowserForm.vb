@@ -375,10 +375,12 @@ Partial Public Class BrowserForm
 
     Private Sub Size64StripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Size64StripMenuItem.Click
         TexCache.SetThumbSize(64, False)
+        RefreshGroup()
     End Sub
 
     Private Sub Size128StripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Size128StripMenuItem.Click
         TexCache.SetThumbSize(128, False)
+        RefreshGroup()
     End Sub
 
     Private Sub PreferencesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreferencesToolStripMenuItem.Click
@@ -401,18 +403,22 @@ Partial Public Class BrowserForm
 
     Private Sub Size25PercToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Size25PercToolStripMenuItem.Click
         TexCache.SetThumbSize(25, True)
+        RefreshGroup()
     End Sub
 
     Private Sub Size50PercToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Size50PercToolStripMenuItem.Click
         TexCache.SetThumbSize(50, True)
+        RefreshGroup()
     End Sub
 
     Private Sub Size100PercToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Size100PercToolStripMenuItem.Click
         TexCache.SetThumbSize(100, True)
+        RefreshGroup()
     End Sub
 
     Private Sub Size200PercToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Size200PercToolStripMenuItem.Click
         TexCache.SetThumbSize(200, True)
+        RefreshGroup()
     End Sub
 
     Private Sub BrowserControl1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles BrowserControl1.KeyUp

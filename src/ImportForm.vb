@@ -87,16 +87,6 @@ Public Class ImportForm
         Return outp
     End Function
 
-    Function ConvertTo32bit(ByVal bmp As Bitmap) As Bitmap
-        ' A new Bitmap of this size is 32bpp ARGB, so later steps work on ARGB pixels whatever the
-        ' source format.
-        Dim outp As New Bitmap(bmp.Width, bmp.Height)
-        Dim g As Graphics = Graphics.FromImage(outp)
-        g.DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
-        g.Dispose()
-        Return outp
-    End Function
-
     Function IsPowerOfTwo(ByVal num As Integer) As Boolean
         Dim t As Integer = 1
         ' Powers above 65536, zero and negatives give False.
