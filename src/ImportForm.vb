@@ -148,7 +148,7 @@ Public Class ImportForm
         For i As Integer = 0 To name.Length - 1
             c = name(i)
             b = Nothing
-            Dim a As Integer = Asc(c)
+            Dim a As Integer = AscW(c)
             If (a >= AscW("A") And a <= AscW("Z")) _
             Or (a >= AscW("a") And a <= AscW("z")) _
             Or (a >= AscW("0") And a <= AscW("9")) _

@@ -33,18 +33,21 @@ Module Ui
     End Function
 
     ''' <summary>
-    ''' The next modal dialog that opens is handed to act once it shows.
+    ''' The next window that opens, other than the loading bar, is handed to act once it shows.
+    ''' The timer is returned so that a test can withdraw an answer that was not needed.
     ''' </summary>
-    Sub Answer(ByVal act As Action(Of Form))
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
-        Dim shown As Integer = Application.OpenForms.Count
+    Function Answer(ByVal act As Action(Of Form)) As System.Windows.Forms.Timer
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 150}
+        Dim before As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
         AddHandler t.Tick, Sub()
-                               If Application.OpenForms.Count <= shown Then Return
+                               Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso Not before.Contains(x) AndAlso Not TypeOf x Is LoadingForm)
+                               If f Is Nothing Then Return
                                t.Stop()
-                               act(Application.OpenForms(Application.OpenForms.Count - 1))
+                               act(f)
                            End Sub
         t.Start()
-    End Sub
+        Return t
+    End Function
 
     Function Find(ByVal c As Control, ByVal pred As Func(Of Control, Boolean)) As Control
         If pred(c) Then Return c
@@ -91,8 +94,62 @@ Module Ui
         Return l
     End Function
 
-    Sub Key(ByVal c As Control, ByVal k As Keys, Optional ByVal up As Boolean = False)
-        c.GetType().GetMethod(If(up, "OnKeyUp", "OnKeyDown"), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
+    ''' <summary>
+    ''' Raises a control's input event (OnKeyUp, OnMouseClick ...) as the window system would.
+    ''' </summary>
+    Sub Raise(ByVal c As Control, ByVal handler As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
     End Sub
+
+    Sub SelectTile(ByVal f As BrowserForm, ByVal name As String)
+        f.BrowserControl1.SelectedItem = f.BrowserControl1.Content.SelectMany(Function(g) g.Items).First(Function(i) i.Obj.ObjectNameStr = name)
+    End Sub
+
+    Sub SaveAs(ByVal f As BrowserForm, ByVal file As String)
+        Answer(Sub(d) Type(d, file, "Save"))
+        f.SaveToolStripMenuItem.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' The pixels of a decoded texture, row by row.
+    ''' </summary>
+    Function Pixels(ByVal bmp As Bitmap) As Color()
+        Dim l As New List(Of Color)
+        For y As Integer = 0 To bmp.Height - 1
+            For x As Integer = 0 To bmp.Width - 1
+                l.Add(bmp.GetPixel(x, y))
+            Next
+        Next
+        Return l.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The text of a message box (Mono draws it, so it is read from the box itself).
+    ''' </summary>
+    Function MessageText(ByVal box As Form) As String
+        Return box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
+    End Function
+
+    ''' <summary>
+    ''' Lets the window system run until the condition holds, as a user would wait.
+    ''' </summary>
+    Sub Pump(ByVal until As Func(Of Boolean))
+        Dim limit As Date = Date.Now.AddSeconds(10)
+        While Not until()
+            If Date.Now > limit Then Throw New TimeoutException()
+            Application.DoEvents()
+            Thread.Sleep(10)
+        End While
+    End Sub
+
+    Function Png(ByVal file As String, ByVal c As Color, ByVal size As Integer) As String
+        Using b As New Bitmap(size, size)
+            Using g As Graphics = Graphics.FromImage(b)
+                g.Clear(c)
+            End Using
+            b.Save(file, Imaging.ImageFormat.Png)
+        End Using
+        Return file
+    End Function
 
 End Module

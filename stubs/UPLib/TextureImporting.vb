@@ -12,6 +12,10 @@ Partial Public Module Textures
         For i = 0 To pal.Entries.Length - 1
             pal.Entries(i) = If(i < palette.Length, palette(i), Color.Black)
         Next
+        ' GDI+ draws palette alpha only when the palette says it has some, a flag with no setter.
+        If palette.Any(Function(c) c.A < 255) Then
+            GetType(ColorPalette).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).First(Function(f) f.FieldType Is GetType(Integer)).SetValue(pal, 1)
+        End If
         bmp.Palette = pal
         Dim d = bmp.LockBits(New Rectangle(0, 0, width, height), ImageLockMode.WriteOnly, PixelFormat.Format8bppIndexed)
         For y = 0 To height - 1
