@@ -231,7 +231,7 @@ Namespace PackageClasses
                 If v >= 64 Then w.WriteCompact(b.Length)
                 w.Write(b) : w.Write(NameFlags(i))
             Next
-            Dim serial As New List(Of Integer)
+            Dim serial As New List(Of Integer), sizes As New List(Of Integer)
             For Each e As ExportTableItem In ExportTable
                 serial.Add(CInt(ms.Position))
                 Dim cls As String = GetShortObjectName(e.ClassRef)
@@ -240,6 +240,7 @@ Namespace PackageClasses
                 Else
                     w.Write(e.Data.ToArray())
                 End If
+                sizes.Add(CInt(ms.Position) - serial(serial.Count - 1))
             Next
             Dim ipos As Long = ms.Position
             For Each m As ImportTableItem In ImportTable
@@ -247,7 +248,7 @@ Namespace PackageClasses
             Next
             Dim eo As Long = ms.Position
             For i As Integer = 0 To ExportTable.Count - 1
-                Dim e As ExportTableItem = ExportTable(i), size As Integer = e.Data.ToArray().Length
+                Dim e As ExportTableItem = ExportTable(i), size As Integer = sizes(i)
                 w.WriteCompact(e.ClassRef) : w.WriteCompact(e.SuperRef) : w.Write(e.Package) : w.WriteCompact(e.ObjectName) : w.Write(e.ObjectFlags)
                 w.WriteCompact(size)
                 If size > 0 Then w.WriteCompact(serial(i))
