@@ -206,6 +206,20 @@ Public Class RuleTests
                End Sub)
     End Sub
 
+    ' Two colours whose difference is at right angles to their bounding box's diagonal.
+    <Fact>
+    Sub ImportDxtKeepsBothColoursOfATwoColourBlock()
+        Ui.Run(Sub()
+                   Dim src As New Bitmap(4, 4)
+                   For i = 0 To 15 : src.SetPixel(i Mod 4, i \ 4, If(i Mod 4 < 2, Color.Red, Color.Lime)) : Next
+                   Dim f = Form()
+                   f.rbFormatDXT1.Checked = True
+                   Dim o = TexCache.LoadTex(f.Pkg.ExportTable(f.ImportBitmap(src, "T") - 1), False).Bitmap
+                   Assert.Equal(Color.Red.ToArgb(), o.GetPixel(0, 0).ToArgb())
+                   Assert.Equal(Color.Lime.ToArgb(), o.GetPixel(3, 3).ToArgb())
+               End Sub)
+    End Sub
+
     ' An indexed source with no transparent entry: P8 masked makes entry 0 the mask colour, and
     ' the other pixels keep their colours.
     <Fact>

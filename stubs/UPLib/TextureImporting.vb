@@ -246,11 +246,14 @@ Partial Public Module Textures
                     mean(ch) += p(ch) / use.Count : lo(ch) = Math.Min(lo(ch), p(ch)) : hi(ch) = Math.Max(hi(ch), p(ch))
                 Next
             Next
-            Dim e0 = hi, e1 = lo, ax() As Single = {hi(0) - lo(0), hi(1) - lo(1), hi(2) - lo(2)}, cov(2, 2) As Single
+            Dim e0 = hi, e1 = lo, ax() As Single, cov(2, 2) As Single
             If Not fast And use.Count > 0 Then
                 For Each p In use
                     For i = 0 To 2 : For j = 0 To 2 : cov(i, j) += (p(i) - mean(i)) * (p(j) - mean(j)) : Next : Next
                 Next
+                ' The power iteration starts from the covariance column of the largest variance.
+                Dim k = If(cov(0, 0) >= cov(1, 1) And cov(0, 0) >= cov(2, 2), 0, If(cov(1, 1) >= cov(2, 2), 1, 2))
+                ax = {cov(0, k), cov(1, k), cov(2, k)}
                 For it = 1 To 8 ' power iteration
                     Dim nx(2) As Single, m = 0F
                     For i = 0 To 2
