@@ -26,6 +26,8 @@ Public Class ImportForm
         End Try
 
         If cbAnimation.Checked Then
+            ' A declined file returns 0 and takes no part in the chain.
+            out_objrefs.RemoveAll(Function(r) r = 0)
             SetAnimation(out_objrefs, CSng(nuFrameRate.Value))
         End If
     End Sub

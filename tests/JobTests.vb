@@ -291,6 +291,21 @@ Public Class JobTests
                    Assert.Equal(pkg.FindObject("flag_f1"), f0.GetProperties().GetInt("AnimNext", 0))
                    Assert.Equal(12.5F, f0.GetProperties().GetFloat("MaxFrameRate", 0))
                    Assert.Equal("12.5", Settings.GetProp("import_anim_rate", ""))
+                   ' The same GIF again with "Create animation" ticked, both frames declined: nothing changes.
+                   Dim declined As Boolean = False
+                   Ui.Answer(Sub(d)
+                                 Ui.Answer(Sub(m)
+                                               Ui.Answer(Sub(m2) Ui.Press(m2, "No"))
+                                               Ui.Press(m, "No")
+                                           End Sub)
+                                 CType(d, ImportForm).cbAnimation.Checked = True
+                                 CType(d, ImportForm).btnOK.PerformClick()
+                                 declined = True
+                             End Sub)
+                   Ui.Raise(f.BrowserControl1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {gif}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
+                   Ui.Pump(Function() declined)
+                   Assert.Equal(7, Ui.Tiles(f).Count)
+                   Assert.Equal(pkg.FindObject("flag_f1"), f0.GetProperties().GetInt("AnimNext", 0))
                    ' File > Import: a P8 texture with its mip-maps in a new group.
                    Dim question As String = ""
                    Dim import As Action(Of String) = Sub(format)
