@@ -5,7 +5,7 @@ Imports UPLib
 Partial Public Class BrowserForm
 
     Private pkg As Package
-    Private pkgFile As String
+    Private pkgFile As String = ""
     Private DontRefresh As Boolean
     Private DroppedImageFiles() As String
 
@@ -323,6 +323,7 @@ Partial Public Class BrowserForm
             ' Every save writes the package with a new GUID.
             pkg.SetRandomGUID()
             pkg.Save(SaveDlg.FileName)
+            pkgFile = SaveDlg.FileName
             Me.Text = Path.GetFileName(SaveDlg.FileName) & " - " & "YTexBrowser"
         End If
     End Sub

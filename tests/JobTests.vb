@@ -226,21 +226,31 @@ Public Class JobTests
     <Fact>
     Sub BatchExportWritesEveryTextureAndSkipsPathsLeavingTheFolder()
         Ui.Run(Sub()
-                   Dim f As BrowserForm = Ui.Browser(Sample69)
-                   ' A name from the package that climbs out of the export folder.
-                   Ui.SelectTile(f, "Glow")
-                   Ui.Answer(Sub(d) Ui.Type(d, "../../escaped", "OK"))
-                   f.RenameToolStripMenuItem.PerformClick()
+                   ' Right after the start, before any package file is opened, there is nothing to write.
+                   Dim f As BrowserForm = Ui.Browser()
                    Dim dir As String = Ui.TempDir()
                    Dim out As String = Path.Combine(dir, "out")
                    Directory.CreateDirectory(out)
                    f.BatchExportDlg.SelectedPath = out
                    Ui.Answer(Sub(d) Ui.Press(d, "OK"))
                    f.BatchExportToolStripMenuItem.PerformClick()
+                   Assert.Empty(Directory.GetFileSystemEntries(out))
+                   Ui.Browser(Sample69)
+                   ' A name from the package that climbs out of the export folder.
+                   Ui.SelectTile(f, "Glow")
+                   Ui.Answer(Sub(d) Ui.Type(d, "../../escaped", "OK"))
+                   f.RenameToolStripMenuItem.PerformClick()
+                   Ui.Answer(Sub(d) Ui.Press(d, "OK"))
+                   f.BatchExportToolStripMenuItem.PerformClick()
                    Dim files = Directory.GetFiles(dir, "*", SearchOption.AllDirectories).Select(Function(x) x.Substring(dir.Length + 1)).OrderBy(Function(x) x)
                    Assert.Equal({"out/sample69/Floors/Anim_f0.bmp", "out/sample69/Floors/Anim_f1.bmp", "out/sample69/Floors/Tile.bmp", "out/sample69/Walls/Brick.bmp"}, files)
                    Dim brick As New Bitmap(Path.Combine(out, "sample69", "Walls", "Brick.bmp"))
                    Assert.Equal(Color.FromArgb(0, 255, 0).ToArgb(), brick.GetPixel(1, 0).ToArgb())
+                   ' After Save as, the export folder takes the saved file's name.
+                   Ui.SaveAs(f, Path.Combine(dir, "saved.utx"))
+                   Ui.Answer(Sub(d) Ui.Press(d, "OK"))
+                   f.BatchExportToolStripMenuItem.PerformClick()
+                   Assert.True(File.Exists(Path.Combine(out, "saved", "Walls", "Brick.bmp")))
                End Sub)
     End Sub
 
