@@ -136,7 +136,8 @@ Public Class BrowserControl
 
         Dim scrbrush As New Drawing.SolidBrush(Color.FromArgb(83, 99, 87))
 
-        Dim brush As New TextureBrush(My.Resources.uedbg)
+        Dim bg As Bitmap = My.Resources.uedbg
+        Dim brush As New TextureBrush(bg)
         e.Graphics.FillRectangle(brush, 0, 0, Width, Height)
 
         Dim scrbrush2 As New Drawing.SolidBrush(Color.FromArgb(64, 255, 255, 255))
@@ -182,6 +183,15 @@ Public Class BrowserControl
                 End If
             Next
         Next
+
+        ' Each paint creates these, and each resource read makes a new bitmap, so all are released here.
+        headerFont.Dispose()
+        textFont.Dispose()
+        textFormat.Dispose()
+        scrbrush.Dispose()
+        scrbrush2.Dispose()
+        brush.Dispose()
+        bg.Dispose()
     End Sub
 
     Private Sub BrowserControl_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
