@@ -7,94 +7,95 @@ Module BitmapLoadSave
     ''' 256-colour palette. Any other layout throws.
     ''' </summary>
     Function ReadPCX(ByVal file As String) As Bitmap
-        Dim reader As New BinaryReader(New FileStream(file, FileMode.Open, FileAccess.Read))
-        Dim pal(255) As Color
-        Dim id As Byte = reader.ReadByte
-        If id <> 10 Then Throw New Exception("Bad file identifier.")
-        ' Version byte, not checked.
-        reader.ReadByte()
-        Dim encoding As Byte = reader.ReadByte()
-        If encoding <> 1 Then Throw New Exception("Only compressed files are supported.")
-        Dim bitsperplane As Byte = reader.ReadByte()
-        If bitsperplane <> 8 Then Throw New Exception("Not supported format (bitsperplane <> 8).")
-        Dim xStart As UInt16 = reader.ReadUInt16()
-        Dim yStart As UInt16 = reader.ReadUInt16()
-        Dim xEnd As UInt16 = reader.ReadUInt16()
-        Dim yEnd As UInt16 = reader.ReadUInt16()
-        Dim horzres As UInt16 = reader.ReadUInt16()
-        Dim vertres As UInt16 = reader.ReadUInt16()
-        ' Skips the 48-byte header palette and the reserved byte after it.
-        reader.ReadBytes(48)
-        reader.ReadByte()
-        Dim colorplanes As Byte = reader.ReadByte()
-        If colorplanes <> 1 Then Throw New Exception("Not supported format (colorplanes <> 1).")
-        Dim bytesperscanline As UInt16 = reader.ReadUInt16()
-        If xEnd < xStart OrElse yEnd < yStart Then Throw New Exception("Bad image dimensions.")
-        ' Both corners are inclusive, so xStart 0 and xEnd 63 give a width of 64.
-        Dim imgwidth As Integer = (xEnd - xStart) + 1
-        Dim imgheight As Integer = (yEnd - yStart) + 1
-        If bytesperscanline < imgwidth Then Throw New Exception("Bad image dimensions.")
-        ' The header is 128 bytes. Pixel data always starts there, whatever the unread header
-        ' bytes hold.
-        reader.BaseStream.Position = 128
-        If imgheight > reader.BaseStream.Length - 128 Then Throw New Exception("Bad image dimensions.")
+        Using reader As New BinaryReader(New FileStream(file, FileMode.Open, FileAccess.Read))
+            Dim pal(255) As Color
+            Dim id As Byte = reader.ReadByte
+            If id <> 10 Then Throw New Exception("Bad file identifier.")
+            ' Version byte, not checked.
+            reader.ReadByte()
+            Dim encoding As Byte = reader.ReadByte()
+            If encoding <> 1 Then Throw New Exception("Only compressed files are supported.")
+            Dim bitsperplane As Byte = reader.ReadByte()
+            If bitsperplane <> 8 Then Throw New Exception("Not supported format (bitsperplane <> 8).")
+            Dim xStart As UInt16 = reader.ReadUInt16()
+            Dim yStart As UInt16 = reader.ReadUInt16()
+            Dim xEnd As UInt16 = reader.ReadUInt16()
+            Dim yEnd As UInt16 = reader.ReadUInt16()
+            Dim horzres As UInt16 = reader.ReadUInt16()
+            Dim vertres As UInt16 = reader.ReadUInt16()
+            ' Skips the 48-byte header palette and the reserved byte after it.
+            reader.ReadBytes(48)
+            reader.ReadByte()
+            Dim colorplanes As Byte = reader.ReadByte()
+            If colorplanes <> 1 Then Throw New Exception("Not supported format (colorplanes <> 1).")
+            Dim bytesperscanline As UInt16 = reader.ReadUInt16()
+            If xEnd < xStart OrElse yEnd < yStart Then Throw New Exception("Bad image dimensions.")
+            ' Both corners are inclusive, so xStart 0 and xEnd 63 give a width of 64.
+            Dim imgwidth As Integer = (xEnd - xStart) + 1
+            Dim imgheight As Integer = (yEnd - yStart) + 1
+            If bytesperscanline < imgwidth Then Throw New Exception("Bad image dimensions.")
+            ' The header is 128 bytes. Pixel data always starts there, whatever the unread header
+            ' bytes hold.
+            reader.BaseStream.Position = 128
+            If imgheight > reader.BaseStream.Length - 128 Then Throw New Exception("Bad image dimensions.")
 
-        Dim img(imgwidth - 1, imgheight - 1) As Byte
+            Dim img(imgwidth - 1, imgheight - 1) As Byte
 
-        For y As Integer = 0 To imgheight - 1
-            Dim datasize As UInt16 = colorplanes * bytesperscanline
-            Dim scanline(datasize - 1) As Byte
+            For y As Integer = 0 To imgheight - 1
+                Dim datasize As UInt16 = colorplanes * bytesperscanline
+                Dim scanline(datasize - 1) As Byte
 
-            Dim i As Integer = 0
+                Dim i As Integer = 0
 
-            'scanline
-            Dim quant As Byte
-            Do
-                Dim data As Byte = reader.ReadByte()
-                ' A byte with both top bits set is a run: the low 6 bits give the count (0 to 63)
-                ' and the next byte gives the value. Any other byte is a single literal pixel.
-                If (data And 192) = 192 Then
-                    quant = data And 63
-                    data = reader.ReadByte()
-                Else
-                    quant = 1
-                End If
-                ' A run may not cross the end of the scanline, because each line decodes
-                ' separately.
-                If i + quant > datasize Then Throw New Exception("Bad scanline data.")
-                For x As Integer = i To i + quant - 1
-                    scanline(i) = data
-                    i += 1
+                'scanline
+                Dim quant As Byte
+                Do
+                    Dim data As Byte = reader.ReadByte()
+                    ' A byte with both top bits set is a run: the low 6 bits give the count (0 to 63)
+                    ' and the next byte gives the value. Any other byte is a single literal pixel.
+                    If (data And 192) = 192 Then
+                        quant = data And 63
+                        data = reader.ReadByte()
+                    Else
+                        quant = 1
+                    End If
+                    ' A run may not cross the end of the scanline, because each line decodes
+                    ' separately.
+                    If i + quant > datasize Then Throw New Exception("Bad scanline data.")
+                    For x As Integer = i To i + quant - 1
+                        scanline(i) = data
+                        i += 1
+                    Next
+                Loop While i < datasize
+
+                ' Bytes past imgwidth are line padding and are dropped.
+                For x As Integer = 0 To imgwidth - 1
+                    img(x, y) = scanline(x)
                 Next
-            Loop While i < datasize
 
-            ' Bytes past imgwidth are line padding and are dropped.
-            For x As Integer = 0 To imgwidth - 1
-                img(x, y) = scanline(x)
             Next
 
-        Next
+            ' Skips the byte between the pixel data and the palette. Its value is not checked.
+            reader.ReadByte()
 
-        ' Skips the byte between the pixel data and the palette. Its value is not checked.
-        reader.ReadByte()
+            For i = 0 To 255
+                Dim reda As Byte = reader.ReadByte()
+                Dim greena As Byte = reader.ReadByte()
+                Dim bluea As Byte = reader.ReadByte()
+                pal(i) = color.FromArgb(reda, greena, bluea)
+            Next
 
-        For i = 0 To 255
-            Dim reda As Byte = reader.ReadByte()
-            Dim greena As Byte = reader.ReadByte()
-            Dim bluea As Byte = reader.ReadByte()
-            pal(i) = color.FromArgb(reda, greena, bluea)
-        Next
+            reader.Close()
 
-        reader.Close()
+            Dim resarray(imgwidth * imgheight - 1) As Byte
 
-        Dim resarray(imgwidth * imgheight - 1) As Byte
+            ' Flattens row by row: with width 64, i = 130 maps to x 2, y 2.
+            For i = 0 To imgwidth * imgheight - 1
+                resarray(i) = img(i Mod imgwidth, i \ imgwidth)
+            Next
 
-        ' Flattens row by row: with width 64, i = 130 maps to x 2, y 2.
-        For i = 0 To imgwidth * imgheight - 1
-            resarray(i) = img(i Mod imgwidth, i \ imgwidth)
-        Next
-
-        Return UPLib.Textures.MakeIndexedBitmap(resarray, imgwidth, imgheight, pal)
+            Return UPLib.Textures.MakeIndexedBitmap(resarray, imgwidth, imgheight, pal)
+        End Using
 
     End Function
 

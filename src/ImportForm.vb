@@ -180,6 +180,7 @@ Public Class ImportForm
         Else
             out_objrefs.Add(ImportBitmap(bmp, name))
         End If
+        bmp.Dispose()
         Return out_objrefs
     End Function
 
@@ -211,7 +212,9 @@ Public Class ImportForm
         ' This makes a 32-bit copy even when no scaling happens, since ScaleToPowerOfTwo may hand
         ' back its input unchanged. The copy also applies the masked palette.
         bmp = ConvertTo32bit(bmp)
+        Dim bmp32 As Bitmap = bmp
         bmp = ScaleToPowerOfTwo(bmp)
+        If bmp IsNot bmp32 Then bmp32.Dispose()
 
         Dim dofastdxt As Boolean = Settings.GetBool("import_fastdxt", False)
         Dim dodither As Boolean = Settings.GetBool("import_dither", False)
@@ -247,7 +250,10 @@ Public Class ImportForm
         Pkg.AddImport("Core", "Package", "None", "Engine")
 
         If palettized Then
+            ' The list's bitmaps are replaced by palettized copies, so the old ones are released.
+            Dim unpalettized As New List(Of Bitmap)(bmp_List)
             TextureImporting.PalettizeBitmapsBright(bmp_List, hasMskAlpha, dodither)
+            For Each b In unpalettized : b.Dispose() : Next
             Dim pal = bmp_List(0).Palette.Entries
             Dim palexp As New ExportTableItem(Pkg)
             palexp.ClassRef = Pkg.AddImport("Core", "Class", "Engine", "Palette")
@@ -268,6 +274,8 @@ Public Class ImportForm
             End Select
             tex.MipMaps.Add(New MipMap With {.Data = data, .Width = bmp_List(i).Width, .Height = bmp_List(i).Height})
         Next
+        For Each b In bmp_List : b.Dispose() : Next
+        bmp.Dispose()
         If hasAlpha Then tex.Props.SetProp("bAlphaBlend", EPropertyType.BoolProperty, 1)
         If hasMskAlpha Then tex.Props.SetProp("bMasked", EPropertyType.BoolProperty, 1)
         ' ExportTable.Count is the 1-based reference of the palette export added above, as long as
