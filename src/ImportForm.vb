@@ -250,8 +250,10 @@ Public Class ImportForm
         Pkg.AddImport("Core", "Package", "None", "Engine")
 
         If palettized Then
-            ' The list's bitmaps are replaced by palettized copies, so the old ones are released.
+            ' The list's bitmaps are replaced by palettized copies, so the old ones are released;
+            ' bmp itself, the list's only one without mip-maps, is still read below and released at the end.
             Dim unpalettized As New List(Of Bitmap)(bmp_List)
+            unpalettized.Remove(bmp)
             TextureImporting.PalettizeBitmapsBright(bmp_List, hasMskAlpha, dodither)
             For Each b In unpalettized : b.Dispose() : Next
             Dim pal = bmp_List(0).Palette.Entries

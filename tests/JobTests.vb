@@ -318,14 +318,14 @@ Public Class JobTests
                    Assert.Equal(pkg.FindObject("flag_f1"), f0.GetProperties().GetInt("AnimNext", 0))
                    ' File > Import: a P8 texture with its mip-maps in a new group.
                    Dim question As String = ""
-                   Dim import As Action(Of String) = Sub(format)
+                   Dim import As Action(Of String, Boolean) = Sub(format, mips)
                                                          Ui.Answer(Sub(d)
                                                                        Dim imp As ImportForm = d
                                                                        Ui.Answer(Sub(o) Ui.Type(o, png, "Open"))
                                                                        imp.btnAdd.PerformClick()
                                                                        CType(Ui.Find(imp, Function(c) c.Name = format), RadioButton).Checked = True
                                                                        imp.cbAnimation.Checked = False
-                                                                       imp.cbMipMaps.Checked = True
+                                                                       imp.cbMipMaps.Checked = mips
                                                                        imp.cmbGroup.Text = "Stones"
                                                                        Dim guard As System.Windows.Forms.Timer = Ui.Answer(Sub(m)
                                                                                                                                question = Ui.MessageText(m)
@@ -336,17 +336,21 @@ Public Class JobTests
                                                                    End Sub)
                                                          f.ImportToolStripMenuItem.PerformClick()
                                                      End Sub
-                   import("rbFormatP8")
+                   import("rbFormatP8", True)
                    Assert.Contains("Stones:red_sq (8x8) P8", Ui.Tiles(f))
                    Dim sq As ExportTableItem = pkg.ExportTable(pkg.FindObject("red_sq") - 1)
                    Assert.Equal({8, 4, 2}, GetTexture(sq).MipMaps.Select(Function(m) m.Width))
                    ' The same name again: replaced after Yes, in its group, with the new format.
                    Assert.Equal("", question)
-                   import("rbFormatDXT5")
+                   import("rbFormatDXT5", True)
                    Assert.Equal("Texture Stones.red_sq already exists. Replace?", question)
                    Assert.Contains("Stones:red_sq (8x8) DXT5", Ui.Tiles(f))
                    Assert.Equal(8, Ui.Tiles(f).Count)
                    Assert.Equal("dxt5", Settings.GetProp("import_format", ""))
+                   ' P8 without mip-maps: one level, still red after saving below.
+                   import("rbFormatP8", False)
+                   Assert.Contains("Stones:red_sq (8x8) P8", Ui.Tiles(f))
+                   Assert.Equal({8}, GetTexture(pkg.ExportTable(pkg.FindObject("red_sq") - 1)).MipMaps.Select(Function(m) m.Width))
                    ' Saved and opened again: the same tiles and colours.
                    Dim tiles As List(Of String) = Ui.Tiles(f)
                    Dim file As String = Path.Combine(dir, "imported.utx")
