@@ -134,22 +134,22 @@ Public Class BrowserControl
         Dim textFont As New Font("Arial", 7)
         Dim textFormat As New StringFormat() With {.Alignment = StringAlignment.Center}
 
-        Dim scrbrush As New Drawing.SolidBrush(Color.FromArgb(83, 99, 87))
+        Dim selectionBrush As New Drawing.SolidBrush(Color.FromArgb(83, 99, 87))
 
         Dim bg As Bitmap = My.Resources.uedbg
         Dim brush As New TextureBrush(bg)
         e.Graphics.FillRectangle(brush, 0, 0, Width, Height)
 
-        Dim scrbrush2 As New Drawing.SolidBrush(Color.FromArgb(64, 255, 255, 255))
+        Dim scrollThumbBrush As New Drawing.SolidBrush(Color.FromArgb(64, 255, 255, 255))
 
-        Dim scrch As Single
+        Dim thumbTop As Single
 
         ' Skipping when Height is 66 or less or ScrollMax is 0 avoids an empty or negative track
         ' and a division by zero. The 66-pixel thumb travels over Height - 66: Height 366,
         ' ScrollPos 50 and ScrollMax 100 put its top at 150.
         If Height > 66 And ScrollMax <> 0 Then
-            scrch = (ScrollPos / ScrollMax) * (Height - 66)
-            e.Graphics.FillRectangle(scrbrush2, Width - 22, scrch, 18, 66)
+            thumbTop = (ScrollPos / ScrollMax) * (Height - 66)
+            e.Graphics.FillRectangle(scrollThumbBrush, Width - 22, thumbTop, 18, 66)
         End If
 
         For Each grp In VisibleGroups
@@ -159,7 +159,7 @@ Public Class BrowserControl
                 Dim rect As New Rectangle(i.Position - New Point(0, ScrollPos), i.TotalSize)
                 ' Only tiles touching the invalidated area are drawn.
                 If rect.IntersectsWith(e.ClipRectangle) Then
-                    If SelectedItem Is i Then e.Graphics.FillRectangle(scrbrush, i.Position.X, i.Position.Y - ScrollPos, i.TotalSize.Width, i.TotalSize.Height)
+                    If SelectedItem Is i Then e.Graphics.FillRectangle(selectionBrush, i.Position.X, i.Position.Y - ScrollPos, i.TotalSize.Width, i.TotalSize.Height)
                     Dim pt As Point = i.Position
                     pt.Y -= ScrollPos
                     pt += New Point(TileMarginLeft, TileMarginTop)
@@ -175,10 +175,10 @@ Public Class BrowserControl
                     e.Graphics.DrawImage(i.Icon, pos.X, pos.Y, sz.Width, sz.Height)
 
 
-                    ' The caption sits in the bottom margin, 2 pixels below the image area,
-                    ' centred over the full tile width.
-                    Dim texty As Integer = i.Position.Y - ScrollPos + i.TotalSize.Height - TileMarginBottom + 2
-                    Dim textheight As Integer = TileMarginBottom - 2
+                    ' The caption sits in the bottom margin, TileTextYOffset pixels below the image
+                    ' area, centred over the full tile width.
+                    Dim texty As Integer = i.Position.Y - ScrollPos + i.TotalSize.Height - TileMarginBottom + TileTextYOffset
+                    Dim textheight As Integer = TileMarginBottom - TileTextYOffset
                     e.Graphics.DrawString(i.Text, textFont, Brushes.White, New Rectangle(i.Position.X, texty, i.TotalSize.Width, textheight), textFormat)
                 End If
             Next
@@ -188,8 +188,8 @@ Public Class BrowserControl
         headerFont.Dispose()
         textFont.Dispose()
         textFormat.Dispose()
-        scrbrush.Dispose()
-        scrbrush2.Dispose()
+        selectionBrush.Dispose()
+        scrollThumbBrush.Dispose()
         brush.Dispose()
         bg.Dispose()
     End Sub
