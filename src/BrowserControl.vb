@@ -42,8 +42,8 @@ Public Class BrowserControl
             End Get
         End Property
 
-        Public Sub New(ByVal brows As BrowserControl)
-            MyBrowser = brows
+        Public Sub New(ByVal browser As BrowserControl)
+            MyBrowser = browser
         End Sub
 
     End Class
@@ -293,45 +293,43 @@ Public Class BrowserControl
     End Sub
 
     Private Sub BrowserControl_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        Dim x As List(Of Group) = VisibleGroups
-        If x.Count = 0 Then Return
+        Dim groups As List(Of Group) = VisibleGroups
+        If groups.Count = 0 Then Return
 
         Select Case e.KeyCode
 
-            ' Left and Right step through tiles in reading order across group boundaries. Here
-            ' cols is the index within the group, rows is the group index, and itmind is that
-            ' group's item count.
+            ' Left and Right step through tiles in reading order across group boundaries.
             Case Keys.Left, Keys.Right
                 If SelectedItem Is Nothing Then
                     SelectFirstVisibleItem()
                     Refresh()
                     Exit Sub
                 End If
-                Dim cols As Integer = -1, rows As Integer = -1, itmind As Integer = -1
-                For i = 0 To x.Count - 1
-                    cols = x(i).Items.IndexOf(SelectedItem)
-                    If cols <> -1 Then
-                        rows = i
-                        itmind = x(i).Items.Count
+                Dim itemIndex As Integer = -1, groupIndex As Integer = -1, itemCount As Integer = -1
+                For i = 0 To groups.Count - 1
+                    itemIndex = groups(i).Items.IndexOf(SelectedItem)
+                    If itemIndex <> -1 Then
+                        groupIndex = i
+                        itemCount = groups(i).Items.Count
                         Exit For
                     End If
                 Next
                 ' Left on the very first tile and Right on the very last tile leave the selection
                 ' where it is.
-                If cols = 0 And rows = 0 And e.KeyCode = Keys.Left Then
-                ElseIf cols = itmind - 1 And rows = x.Count - 1 And e.KeyCode = Keys.Right Then
-                ElseIf cols = 0 And e.KeyCode = Keys.Left Then
-                    rows -= 1
-                    cols = x(rows).Items.Count - 1
-                ElseIf cols = itmind - 1 And e.KeyCode = Keys.Right Then
-                    rows += 1
-                    cols = 0
+                If itemIndex = 0 And groupIndex = 0 And e.KeyCode = Keys.Left Then
+                ElseIf itemIndex = itemCount - 1 And groupIndex = groups.Count - 1 And e.KeyCode = Keys.Right Then
+                ElseIf itemIndex = 0 And e.KeyCode = Keys.Left Then
+                    groupIndex -= 1
+                    itemIndex = groups(groupIndex).Items.Count - 1
+                ElseIf itemIndex = itemCount - 1 And e.KeyCode = Keys.Right Then
+                    groupIndex += 1
+                    itemIndex = 0
                 ElseIf e.KeyCode = Keys.Left Then
-                    cols -= 1
+                    itemIndex -= 1
                 ElseIf e.KeyCode = Keys.Right Then
-                    cols += 1
+                    itemIndex += 1
                 End If
-                SelectedItem = x(rows).Items(cols)
+                SelectedItem = groups(groupIndex).Items(itemIndex)
 
 
                 ScrollToSelectedItem()
@@ -339,12 +337,12 @@ Public Class BrowserControl
                 Refresh()
 
             Case Keys.Home
-                SelectedItem = x(0).Items(0)
+                SelectedItem = groups(0).Items(0)
                 SetScrollPos(0)
                 Refresh()
             Case Keys.End
-                Dim hm As Group = x(x.Count - 1)
-                SelectedItem = hm.Items(hm.Items.Count - 1)
+                Dim lastGroup As Group = groups(groups.Count - 1)
+                SelectedItem = lastGroup.Items(lastGroup.Items.Count - 1)
                 ScrollToSelectedItem()
                 Refresh()
 
