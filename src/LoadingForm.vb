@@ -9,13 +9,13 @@ Public Class LoadingForm
         Me.Refresh()
     End Sub
 
-    Public Sub SetProgress(ByVal perc As Single)
+    Public Sub SetProgress(ByVal fraction As Single)
         ' Non-finite or out-of-range input is clamped to 0..1, keeping Value within 0..100.
-        If Single.IsInfinity(perc) Then perc = 0.0F
-        If Single.IsNaN(perc) Then perc = 0.0F
-        If perc < 0.0F Then perc = 0.0F
-        If perc > 1.0F Then perc = 1.0F
-        pbLoading.Value = perc * 100
+        If Single.IsInfinity(fraction) Then fraction = 0.0F
+        If Single.IsNaN(fraction) Then fraction = 0.0F
+        If fraction < 0.0F Then fraction = 0.0F
+        If fraction > 1.0F Then fraction = 1.0F
+        pbLoading.Value = fraction * 100
         pbLoading.Refresh()
     End Sub
 End Class
