@@ -79,10 +79,10 @@ Module BitmapLoadSave
             reader.ReadByte()
 
             For i = 0 To 255
-                Dim reda As Byte = reader.ReadByte()
-                Dim greena As Byte = reader.ReadByte()
-                Dim bluea As Byte = reader.ReadByte()
-                pal(i) = color.FromArgb(reda, greena, bluea)
+                Dim red As Byte = reader.ReadByte()
+                Dim green As Byte = reader.ReadByte()
+                Dim blue As Byte = reader.ReadByte()
+                pal(i) = Color.FromArgb(red, green, blue)
             Next
 
             reader.Close()
@@ -114,7 +114,7 @@ Module BitmapLoadSave
 
     Sub SaveBitmap(ByVal bmp As Bitmap, ByVal file As String)
 
-        Dim format As imaging.ImageFormat
+        Dim format As Imaging.ImageFormat
         Dim useown As Boolean = False
 
         Select Case Path.GetExtension(file).ToLower()
