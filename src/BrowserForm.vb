@@ -129,9 +129,9 @@ Partial Public Class BrowserForm
         Dim l As New List(Of Integer)()
         For n As Integer = 0 To pkg.ExportTable.Count - 1
             If (Utils.IsTexture(pkg.ExportTable(n))) Then
-                Dim an As Integer = pkg.ExportTable(n).Package
-                If (Not l.Contains(an)) Then
-                    l.Add(an)
+                Dim groupRef As Integer = pkg.ExportTable(n).Package
+                If (Not l.Contains(groupRef)) Then
+                    l.Add(groupRef)
                 End If
             End If
         Next
