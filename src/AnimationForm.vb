@@ -47,7 +47,7 @@ Public Class AnimationForm
         LoadingForm.ShowAt(Me, "Loading...")
         Dim ret As New List(Of Sequence)
         Try
-            Dim d As New Dictionary(Of Integer, Integer)
+            Dim nextOf As New Dictionary(Of Integer, Integer)
             Dim firsts As New List(Of Integer)
             Dim done(pkg.ExportTable.Count - 1) As Boolean
             For i As Integer = 0 To pkg.ExportTable.Count - 1
@@ -57,15 +57,15 @@ Public Class AnimationForm
                     If Not anim_next = 0 Then
                         ' Keys and values are 1-based export indexes, so every lookup into
                         ' ExportTable subtracts one. Zero means no next frame and is never stored.
-                        d.Add(i + 1, anim_next)
+                        nextOf.Add(i + 1, anim_next)
                     End If
                 End If
             Next
             ' A first frame is a key that no other entry points to. A chain that is a pure cycle
             ' has no such key, so it is never listed.
-            For Each kvp1 As KeyValuePair(Of Integer, Integer) In d
+            For Each kvp1 As KeyValuePair(Of Integer, Integer) In nextOf
                 Dim has_prev As Boolean = False
-                For Each kvp2 As KeyValuePair(Of Integer, Integer) In d
+                For Each kvp2 As KeyValuePair(Of Integer, Integer) In nextOf
                     If kvp2.Value = kvp1.Key Then
                         has_prev = True
                         Exit For
@@ -78,27 +78,27 @@ Public Class AnimationForm
 
             For i As Integer = 0 To firsts.Count - 1
                 Dim seq As New Sequence
-                Dim sequence_start As Integer = firsts(i)
-                Dim eti As ExportTableItem = pkg.ExportTable(sequence_start - 1)
+                Dim frameRef As Integer = firsts(i)
+                Dim eti As ExportTableItem = pkg.ExportTable(frameRef - 1)
                 seq.Name = eti.ObjectNameStr
                 Dim props As Properties = eti.GetProperties()
                 ' Both rates come only from the first frame and default to 10 when absent.
                 seq.MinFrameRate = props.GetFloat("MinFrameRate", 10.0!)
                 seq.MaxFrameRate = props.GetFloat("MaxFrameRate", 10.0!)
-                done(sequence_start - 1) = True
+                done(frameRef - 1) = True
                 Do
                     seq.Frames.Add(New Frame(TexCache.LoadTex(eti, False)))
-                    done(sequence_start - 1) = True
-                    If d.ContainsKey(sequence_start) AndAlso Not d(sequence_start) = 0 Then
-                        sequence_start = d(sequence_start)
+                    done(frameRef - 1) = True
+                    If nextOf.ContainsKey(frameRef) AndAlso Not nextOf(frameRef) = 0 Then
+                        frameRef = nextOf(frameRef)
                         ' The done flags are shared by all sequences. A chain that reaches any
                         ' frame already walked, in this sequence or an earlier one, stops here and
                         ' is reported as a loop.
-                        If done(sequence_start - 1) Then
+                        If done(frameRef - 1) Then
                             MessageBox.Show("Error: Detected a loop in sequence (" & seq.Name & ").")
                             Exit Do
                         End If
-                        eti = pkg.ExportTable(sequence_start - 1)
+                        eti = pkg.ExportTable(frameRef - 1)
                     Else
                         Exit Do
                     End If
