@@ -350,7 +350,7 @@ Public Class JobTests
                    ' P8 without mip-maps: one level, still red after saving below.
                    import("rbFormatP8", False)
                    Assert.Contains("Stones:red_sq (8x8) P8", Ui.Tiles(f))
-                   Assert.Equal({8}, GetTexture(pkg.ExportTable(pkg.FindObject("red_sq") - 1)).MipMaps.Select(Function(m) m.Width))
+                   Assert.Equal({8}, GetTexture(sq).MipMaps.Select(Function(m) m.Width))
                    ' Saved and opened again: the same tiles and colours.
                    Dim tiles As List(Of String) = Ui.Tiles(f)
                    Dim file As String = Path.Combine(dir, "imported.utx")
